@@ -25,8 +25,7 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
             If Not File.Exists("Contacts.txt") Then Return contacts
             For Each line As String In File.ReadAllLines("Contacts.txt", Encoding.UTF8)
                 If line.Trim() = "" Then Continue For
-                Dim f As String() = line.Split(ControlChars.Tab)
-                Array.Resize(f, Math.Max(f.Length, 7))
+                Dim f As String() = (line & New String(ControlChars.Tab, 6)).Split(ControlChars.Tab)
                 Dim web As Uri = Nothing
                 Uri.TryCreate(f(5), UriKind.Absolute, web)
                 contacts.Add(New Contact With {.FileAs = f(0), .MobileTelephoneNumber = f(1), .Email1Address = f(2),

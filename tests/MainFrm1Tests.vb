@@ -20,7 +20,7 @@ Public Class MainFrm1Tests
         Directory.CreateDirectory(folder)
         Directory.SetCurrentDirectory(folder)
         File.WriteAllLines("Contacts.txt", {Jan, "Short" & vbTab & "12345678" & vbTab & "a@b",
-            "No Web" & vbTab & "+420111222333" & vbTab & "web@none.cz" & vbTab & "e2@none.cz" & vbTab & "+420444"})
+            "No Web" & vbTab & "+420111222333" & vbTab & "web@none.cz" & vbTab & "e2@none.cz"})
         form.Show()
     End Sub
 
@@ -85,6 +85,7 @@ Public Class MainFrm1Tests
 
     <Fact>
     Public Sub BrowseContactWithoutWebPageKeepsWebAndMobile2AndStillRebuildsTheMessage()
+        form.Phone1.Text = "old phone"
         form.wwwT.Text = "old web"
         form.Mobile2.Text = "old mobile"
 
@@ -92,7 +93,7 @@ Public Class MainFrm1Tests
 
         Assert.Equal("No Web", form.NameT.Text)
         Assert.Equal("e2@none.cz", form.Email2.Text)
-        Assert.Equal("+420444", form.Phone1.Text)
+        Assert.Equal("", form.Phone1.Text)
         Assert.Equal("old web", form.wwwT.Text)
         Assert.Equal("old mobile", form.Mobile2.Text)
         Assert.Equal(BoxesJoined(), form.MessageT.Text)
