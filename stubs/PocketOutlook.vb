@@ -84,11 +84,14 @@ Namespace Microsoft.WindowsMobile.PocketOutlook
         End Sub
     End Class
 
-    ''' <summary>The session holds the device's one e-mail account.</summary>
+    ''' <summary>The session holds the device's e-mail accounts.</summary>
     Public Class OutlookSession
         Implements IDisposable
 
-        Public ReadOnly Property EmailAccounts As EmailAccount() = {New EmailAccount("Device")}
+        ''' <summary>The device's e-mail accounts: one, named "Device".</summary>
+        Friend Shared ReadOnly DeviceAccounts As New List(Of EmailAccount) From {New EmailAccount("Device")}
+
+        Public ReadOnly Property EmailAccounts As List(Of EmailAccount) = DeviceAccounts
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports Microsoft.WindowsMobile.PocketOutlook
 Imports SendContact
 Imports Xunit
 
@@ -59,8 +60,11 @@ Public Class MainFrm1Tests
                 Next
             End Sub
         timer.Start()
-        button.PerformClick()
-        timer.Dispose()
+        Try
+            button.PerformClick()
+        Finally
+            timer.Dispose()
+        End Try
     End Sub
 
     Private Function Outbox() As String
@@ -84,7 +88,7 @@ Public Class MainFrm1Tests
     End Sub
 
     <Fact>
-    Public Sub BrowseContactWithoutWebPageKeepsWebAndMobile2AndStillRebuildsTheMessage()
+    Public Sub BrowseContactWithoutWebPageEmptiesTheBoxesOfItsMissingFields()
         form.Phone1.Text = "old phone"
         form.wwwT.Text = "old web"
         form.Mobile2.Text = "old mobile"
@@ -93,9 +97,7 @@ Public Class MainFrm1Tests
 
         Assert.Equal("No Web", form.NameT.Text)
         Assert.Equal("e2@none.cz", form.Email2.Text)
-        Assert.Equal("", form.Phone1.Text)
-        Assert.Equal("old web", form.wwwT.Text)
-        Assert.Equal("old mobile", form.Mobile2.Text)
+        Assert.Equal({"", "", ""}, {form.Phone1.Text, form.wwwT.Text, form.Mobile2.Text})
         Assert.Equal(BoxesJoined(), form.MessageT.Text)
     End Sub
 
@@ -129,6 +131,19 @@ Public Class MainFrm1Tests
 
         Assert.Equal(String.Join(Environment.NewLine, {"E-mail", "To: jan@example.com", "Account: Device",
                                                        "Subject: Contact Information", "the contact", ""}), Outbox())
+    End Sub
+
+    <Fact>
+    Public Sub EmailWithNoAccountOnTheDeviceSaysSoAndSendsNothing()
+        OutlookSession.DeviceAccounts.Clear()
+        Try
+            ClickAnswering(form.EmailBtn, "Novak, Jan", "Yes", "OK")
+        Finally
+            OutlookSession.DeviceAccounts.Add(New EmailAccount("Device"))
+        End Try
+
+        Assert.Equal("No e-mail account is set up.", shown.Last())
+        Assert.Equal("", Outbox())
     End Sub
 
     <Fact>

@@ -20,15 +20,14 @@ Public Class MainFrm1
         cd.ShowDialog()
         Try
             appContact = cd.SelectedContact
-            ' Fields are assigned one by one, so an exception partway leaves the earlier boxes
-            ' updated and the later ones as they were.
+            ' A dialog closed without a choice leaves every box as it was.
             If forSend_flg = False Then
                 NameT.Text = appContact.FileAs
                 MobileT.Text = appContact.MobileTelephoneNumber.ToString
                 EmailT.Text = appContact.Email1Address
                 Email2.Text = appContact.Email2Address
                 Phone1.Text = appContact.BusinessTelephoneNumber.ToString
-                wwwT.Text = appContact.WebPage.AbsoluteUri
+                wwwT.Text = If(appContact.WebPage Is Nothing, "", appContact.WebPage.AbsoluteUri)
                 Mobile2.Text = appContact.HomeTelephoneNumber.ToString
 
                 MessageT.Text = NameT.Text & vbNewLine & MobileT.Text & vbNewLine & EmailT.Text & vbNewLine & _
@@ -45,6 +44,7 @@ Public Class MainFrm1
                 forSend_Mobile = ""
             End If
         End Try
+        cd.Dispose()
     End Sub
 
     Private Sub BrowseContactBtn_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseContactBtn.Click
@@ -115,6 +115,10 @@ Public Class MainFrm1
                     emailMessage.Subject = "Contact Information"
                     emailMessage.BodyText = MessageT.Text
                     ' Always sends through the first e-mail account of the session.
+                    If ol.EmailAccounts.Count = 0 Then
+                        MsgBox("No e-mail account is set up.")
+                        Exit Sub
+                    End If
                     Dim myemail As EmailAccount = ol.EmailAccounts(0)
                     'Add the below line to CREATE the email and leave it in your Outbox
                     emailMessage.Send(myemail)
