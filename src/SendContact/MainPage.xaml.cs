@@ -273,7 +273,7 @@ public partial class MainPage : PhoneApplicationPage
                     temp = txt_An + temp;
 
                 button1.Content = temp;
-                textBox1.Text = temp;
+                textBox1.Text = Empfänger_Nummer;
 
                 if (Empfänger_Nummer.Length > 3) 
                     {
@@ -323,9 +323,10 @@ public partial class MainPage : PhoneApplicationPage
             try
                 {
                 StringBuilder builder = new StringBuilder();
-                foreach (Contact c in e.Results)
+                foreach (Contact c in e.Results.Where(r => r.EmailAddresses.Any()))
                     {
                     builder.AppendLine(c.EmailAddresses.First().EmailAddress);
+                    break;
                     }
                 Empfänger_eMailAdresse = builder.ToString();
                 Empfänger_eMailAdresse = Empfänger_eMailAdresse.Remove(Empfänger_eMailAdresse.Length - 2);
@@ -350,9 +351,10 @@ public partial class MainPage : PhoneApplicationPage
             try
                 {
                 StringBuilder builder = new StringBuilder();
-                foreach (Contact c in e.Results)
+                foreach (Contact c in e.Results.Where(r => r.PhoneNumbers.Any()))
                     {
                     builder.AppendLine(c.PhoneNumbers.First().PhoneNumber);
+                    break;
                     }
                 Empfänger_Nummer = builder.ToString();
                 Empfänger_Nummer = Empfänger_Nummer.Remove(Empfänger_Nummer.Length - 2);
@@ -566,7 +568,7 @@ public partial class MainPage : PhoneApplicationPage
 
         void ShowCard()
             {
-            if (Contact_Name.Length > 3)
+            if (Contact_Name.Length > 0)
                 {
                 Card_Text = "姓名:" + "\t\t\t" + Contact_Name + "\r\n";
                 Card_Text += Phones_Part;
@@ -897,7 +899,7 @@ public partial class MainPage : PhoneApplicationPage
 
             if (textBox1.Text.Length > 3)
                 {
-                string temp = textBox1.Text;
+                string temp = textBox1.Text.Replace(txt_An, "");
                 if (!textBox1.Text.Contains(txt_An))
                     textBox1.Text=txt_An+textBox1.Text;
                 if (temp.Length > 3)
@@ -953,6 +955,7 @@ public partial class MainPage : PhoneApplicationPage
             {
             System.IO.Stream stream = TitleContainer.OpenStream(("Sound/" + wavefile));
             SoundEffect sound = SoundEffect.FromStream(stream);
+            stream.Dispose();
             FrameworkDispatcher.Update();
             sound.Play();
             }
